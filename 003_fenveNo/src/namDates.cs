@@ -158,13 +158,13 @@ namespace fenveNo
                         nTmp = checked(yy2 - yy1);
                         break;
                     case 2:
-                        // Every year counts as 365 days regardless of leap years. From 2020-12-31
-                        // to 2021-12-31 gives 365 + (365 - 366) = 364, not 365.
-                        mrs = checked((yy2 - yy1) * 365);
+                        // The days from 1 January of the start year to 1 January of the end year,
+                        // leap years included, plus the difference of the days of the year.
+                        mrs = checked((new DateTime(yy2, 1, 1) - new DateTime(yy1, 1, 1)).Days);
                         nTmp = checked(mrs + (jr2 - jr1));
                         break;
                     case 3:
-                        mrs = checked((yy2 - yy1) * 365);
+                        mrs = checked((new DateTime(yy2, 1, 1) - new DateTime(yy1, 1, 1)).Days);
                         mrs = checked(mrs + (jr2 - jr1));
                         // Hours are days * 24 plus the raw hour difference, so a negative hour
                         // delta is offset by whole days. For example 23:00 to 01:00 the next day
@@ -172,13 +172,13 @@ namespace fenveNo
                         nTmp = checked(mrs * 24 + (ss2 - hs));
                         break;
                     case 4:
-                        mrs = checked((yy2 - yy1) * 365);
+                        mrs = checked((new DateTime(yy2, 1, 1) - new DateTime(yy1, 1, 1)).Days);
                         mrs = checked(mrs + (jr2 - jr1));
                         hs = checked(mrs * 24 + (ss2 - hs));
                         nTmp = checked(hs * 60 + (ff2 - ff1));
                         break;
                     case 5:
-                        mrs = checked((yy2 - yy1) * 365);
+                        mrs = checked((new DateTime(yy2, 1, 1) - new DateTime(yy1, 1, 1)).Days);
                         mrs = checked(mrs + (jr2 - jr1));
                         hs = checked(mrs * 24 + (ss2 - hs));
                         hs = checked(hs * 60 + (ff2 - ff1));
