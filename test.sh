@@ -5,5 +5,6 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Evrerel.slnx -nologo -v quiet
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-tests=(003_fenveNo/tests/bin/Debug/net48/fenveNo.Tests.dll)
+tests=(003_fenveNo/tests/bin/Debug/net48/fenveNo.Tests.dll
+       001_dllEvrerelcj/tests/bin/Debug/net48/dllEvrerelcj.Tests.dll)
 xvfb-run -a mono "$runner" "${tests[@]}" -noshadow

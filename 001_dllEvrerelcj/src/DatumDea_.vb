@@ -565,6 +565,13 @@ Public Class DatumDea_
     End Function
 
     ''' <summary>
+    ''' 是否为表名代码：三个字母或数字
+    ''' </summary>
+    Private Shared Function z_IsBmc(ByVal cBmc As String) As Boolean
+        Return cBmc Like "[A-Za-z0-9][A-Za-z0-9][A-Za-z0-9]"
+    End Function
+
+    ''' <summary>
     ''' 字段名或表名代码只能由字母、数字及下划线组成
     ''' </summary>
     Private Shared Function IsFieldName(ByVal cName As String) As Boolean

@@ -5,6 +5,10 @@ Option Explicit On
 Namespace DatumDealProxy
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub ServerOperCompletedEventHandler(ByVal sender As Object, ByVal e As ServerOperCompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -38,6 +42,10 @@ Public Class ServerOperCompletedEventArgs
 End Class
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub ServerParaCompletedEventHandler(ByVal sender As Object, ByVal e As ServerParaCompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -61,6 +69,10 @@ Public Class ServerParaCompletedEventArgs
         End Get
     End Property
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub GetDataSetCompletedEventHandler(ByVal sender As Object, ByVal e As GetDataSetCompletedEventArgs)
 
 '''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
@@ -88,6 +100,10 @@ Public Class GetDataSetCompletedEventArgs
 End Class
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub GetXmDataSetCompletedEventHandler(ByVal sender As Object, ByVal e As GetXmDataSetCompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -110,6 +126,10 @@ Public Class GetXmDataSetCompletedEventArgs
         End Get
     End Property
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub DatumAccessCompletedEventHandler(ByVal sender As Object, ByVal e As DatumAccessCompletedEventArgs)
 
 '''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
@@ -136,6 +156,10 @@ Public Class DatumAccessCompletedEventArgs
 End Class
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub GetWj1TableCompletedEventHandler(ByVal sender As Object, ByVal e As GetWj1TableCompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -158,6 +182,10 @@ Public Class GetWj1TableCompletedEventArgs
         End Get
     End Property
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub GetHbjsCountCompletedEventHandler(ByVal sender As Object, ByVal e As GetHbjsCountCompletedEventArgs)
 
 '''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
@@ -184,6 +212,10 @@ Public Class GetHbjsCountCompletedEventArgs
 End Class
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub DatumOperateCompletedEventHandler(ByVal sender As Object, ByVal e As DatumOperateCompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -206,6 +238,10 @@ Public Class DatumOperateCompletedEventArgs
         End Get
     End Property
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub DatumOpera2CompletedEventHandler(ByVal sender As Object, ByVal e As DatumOpera2CompletedEventArgs)
 
 '''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42"), _
@@ -233,6 +269,10 @@ Public Class DatumOpera2CompletedEventArgs
 End Class
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub DatumOpera3CompletedEventHandler(ByVal sender As Object, ByVal e As DatumOpera3CompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42"), _
  System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -257,6 +297,10 @@ Public Class DatumOpera3CompletedEventArgs
 End Class
 
 '''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub DatumParaExecuteCompletedEventHandler(ByVal sender As Object, ByVal e As DatumParaExecuteCompletedEventArgs)
+
+'''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")> _
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code")> _
@@ -279,6 +323,10 @@ Public Class DatumParaExecuteCompletedEventArgs
         End Get
     End Property
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42")>  _
+Public Delegate Sub DatumFjToFjCompletedEventHandler(ByVal sender As Object, ByVal e As DatumFjToFjCompletedEventArgs)
 
 '''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42"), _

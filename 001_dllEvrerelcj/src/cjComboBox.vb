@@ -1,0 +1,3 @@
+Public Class cjComboBox
+    Inherits System.Windows.Forms.ComboBox
+End Class
