@@ -13,8 +13,8 @@ Public Class claZchm
     Public Shared Function GetZCHM1() As String
         Dim cRegFile As String = shaDefaultPath & "\" & conRegFile
         If System.IO.File.Exists(cRegFile) = False Then Return ""
-        Dim arrLine() As String = System.IO.File.ReadAllLines(cRegFile)
+        Dim arrLine() As String = fenveNo.namArrays.FileToArr(cRegFile, True)
         If arrLine.Length = 0 Then Return ""
-        Return arrLine(0).Trim
+        Return arrLine(0)
     End Function
 End Class
