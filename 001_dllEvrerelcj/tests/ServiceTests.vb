@@ -106,11 +106,18 @@ Public Class ServiceTests
         Assert.True(oDone.WaitOne(30000))
         Assert.Equal({"first", "False"}, {oArgs.UserState, oArgs.Result})
 
-        oDone.Reset()
-        p.ServerParaAsync(ServerPara.ServerId, "", "cancelled")
-        p.CancelAsync("cancelled")
-        Assert.True(oDone.WaitOne(30000))
+        ' A request whose body never comes holds the stand-in, so the call is still waiting when it is cancelled.
+        Dim oUri As New Uri(zo_Fixture.Url)
+        Using oHold As New Net.Sockets.TcpClient(oUri.Host, oUri.Port)
+            Dim bHead As Byte() = Text.Encoding.ASCII.GetBytes("POST " & oUri.AbsolutePath & " HTTP/1.1" & vbCrLf & "Host: " & oUri.Authority & vbCrLf & "Content-Length: 9" & vbCrLf & vbCrLf)
+            oHold.GetStream().Write(bHead, 0, bHead.Length)
+            oDone.Reset()
+            p.ServerParaAsync(ServerPara.ServerId, "", "cancelled")
+            p.CancelAsync("cancelled")
+            Assert.True(oDone.WaitOne(30000))
+        End Using
         Assert.Equal("cancelled", oArgs.UserState)
         Assert.True(oArgs.Cancelled)
+        Assert.Equal("False", p.ServerPara(ServerPara.IsRegist, ""))
     End Sub
 End Class

@@ -37,7 +37,14 @@ Public Class ListenerHost
         oListener.Start()
         Console.WriteLine("WebDatumDeal stand-in: http://127.0.0.1:" & nPort & "/" & conWebSerFN)
         Do
-            HttpRuntime.ProcessRequest(New ListenerWorkerRequest(oListener.GetContext()))
+            Dim oContext As HttpListenerContext = oListener.GetContext()
+            Try
+                HttpRuntime.ProcessRequest(New ListenerWorkerRequest(oContext))
+            Catch ex As Exception
+                ' A client that drops its connection (a cancelled call) ends only its own request.
+                Console.WriteLine(ex.Message)
+                oContext.Response.Abort()
+            End Try
         Loop
     End Sub
 End Class
