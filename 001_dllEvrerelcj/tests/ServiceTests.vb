@@ -76,7 +76,7 @@ Public Class ServiceTests
         Dim oDs As DataSet = p.GetDataSet(zc_Mm, "", {"Select * From wj1_001", "Select Count(*) AS n From wj1_002"}, 0)
         Assert.Equal(4, oDs.Tables(0).Rows.Count)
         Assert.Equal(0L, oDs.Tables(1).Rows(0)("n"))
-        oDs = p.GetXmDataSet(zc_Mm, "", "002", 0)
+        oDs = p.GetXmDataSet(zc_Mm, "", "002,003", 0)
         Assert.Equal({"wj1_001"}, oDs.Tables.Cast(Of DataTable).Select(Function(t) t.TableName).ToArray())
 
         Assert.Equal("False", p.ServerPara(ServerPara.IsRegist, ""))
@@ -88,6 +88,27 @@ Public Class ServiceTests
         Assert.Equal("", p.DatumFjToFj(zc_Mm, "", "Ljwj_001\a.txt", zc_Mm, "", "Ljwj_002\b.txt", DatumOperDetail.CopyFile))
         Assert.Equal("fj", File.ReadAllText(zo_Fixture.DataPath & "/Slwl_fj/Ljwj_002/b.txt"))
         Assert.NotEqual("", p.DatumFjToFj(zc_Mm, "", "Ljwj_001\none.txt", zc_Mm, "", "Ljwj_002\c.txt", DatumOperDetail.CopyFile))
+    End Sub
+
+    <Fact>
+    Public Sub D10_D11_WhereClausesRunOnTheService()
+        Dim p As WebDatumDeal = zo_Proxy
+        Assert.Equal("", p.DatumOpera2(zc_Mm, "", {"Create Table wj1_003 (rqsj Text, WJ1_C1 Text, WJ1_C2 Text, WJ1_T1 Text, wjzy Text, filenames Text, wjfl Text)",
+            "Insert Into wj1_003 Values('r1','年度总结','张三','2024-2-5 9:3:0','','','01')",
+            "Insert Into wj1_003 Values('r2','合同','总结组','2024-3-1 23:0:0','','','0101')",
+            "Insert Into wj1_003 Values('r3','办法','李四','2024-10-1 0:0:0','','','02')",
+            "Insert Into wj1_003 Values('r4','制度','王五','2023-12-31 8:0:0','','','0102')"}, 0))
+        Dim oWj1b As DataView = TempDirTest.Wj1bView({"WJ1_C1", "标题", 100, 0, 50}, {"WJ1_C2", "作者", 80, 0, 20})
+        Dim GetWhere = Function(cJszd As String, nJsgx As Integer, cJsnr1 As String, cJsnr2 As String) As String
+                           Dim cWhere As String = ""
+                           DatumDea_.GetWj1SqlComm_tj(cWhere, oWj1b, "003", 1, cJszd, nJsgx, cJsnr1, cJsnr2)
+                           Return cWhere
+                       End Function
+        Dim GetRqsj = Function(cWhere As String) p.GetWj1Table(zc_Mm, "", "wj1_003", "rqsj", cWhere, "rqsj~,~0", 1, 20).Rows.Cast(Of DataRow).Select(Function(r) r("rqsj").ToString).ToArray()
+        Assert.Equal({"r1", "r2"}, GetRqsj(GetWhere("", 1, "总结", "False")))
+        Assert.Equal({"r1", "r2"}, GetRqsj(GetWhere("WJ1_T1", 6, "2024-3-1", "2024-1-1")))
+        Assert.Equal({"r3"}, GetRqsj(GetWhere("WJ1_T1", 2, "2024-3-1 10:0:0", "")))
+        Assert.Equal({"r1", "r4"}, GetRqsj(DatumDea_.GetWj1SqlComm_2("01", ",0101,")))
     End Sub
 
     <Fact>

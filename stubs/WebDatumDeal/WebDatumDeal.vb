@@ -1,6 +1,8 @@
 ' Stand-in for the program's data service (WebDatumDeal.asmx), which is not in this project.
 ' Its data is one SQLite file in the data folder given to the host, and that folder's Slwl_fj\
 ' holds the attachments. It has no users: cXxkMm and cConnPara_jh are taken and not checked.
+' The commands are written for SQL Server; z_ToSqlite turns the forms that DatumDea_ builds into SQLite's.
+Imports System.Text.RegularExpressions
 Imports System.Web.Services
 Imports Mono.Data.Sqlite
 
@@ -17,8 +19,26 @@ Public Class WebDatumDeal
         Return oConn
     End Function
 
+    ''' <summary>
+    ''' SQL Server's forms as SQLite takes them: a + of values outside quoted text joins text and adds numbers
+    ''' (z_Plus), and CAST(CONVERT(nvarchar(10), field, 102) AS DateTime) compared with typed dates compares
+    ''' the days of both (z_Date).
+    ''' </summary>
+    Private Shared Function z_ToSqlite(ByVal cSql As String) As String
+        cSql = Regex.Replace(cSql, "CAST\(CONVERT\(nvarchar\(10\), (\w+), 102\) AS DateTime\)((?: Between |[<>=]+)'[^']*'(?: and '[^']*')?)",
+            Function(m) "z_Date(" & m.Groups(1).Value & ")" & Regex.Replace(m.Groups(2).Value, "'[^']*'", "z_Date($0)"), RegexOptions.IgnoreCase)
+        Return Regex.Replace(cSql, "('[^']*'|[\w.]+)(?:\+('[^']*'|[\w.]+))*",
+            Function(m)
+                Dim cPlus As String = m.Groups(1).Value
+                For Each oCapture As Capture In m.Groups(2).Captures
+                    cPlus = "z_Plus(" & cPlus & ", " & oCapture.Value & ")"
+                Next
+                Return cPlus
+            End Function)
+    End Function
+
     Private Shared Function z_Select(ByVal cSql As String, ByVal cTbName As String) As DataTable
-        Using oConn As SqliteConnection = z_Open(), oAdapter As New SqliteDataAdapter(cSql, oConn)
+        Using oConn As SqliteConnection = z_Open(), oAdapter As New SqliteDataAdapter(z_ToSqlite(cSql), oConn)
             Dim oTable As New DataTable(cTbName)
             oAdapter.Fill(oTable)
             Return oTable
@@ -36,6 +56,7 @@ Public Class WebDatumDeal
                         oComm.CommandText = DatumDea_.SqlCommVfpToMdf(arrCommandStr(nIndex), cPar)
                         oComm.Parameters.Add(New SqliteParameter(cPar, arrParaStri(nIndex)))
                     End If
+                    oComm.CommandText = z_ToSqlite(oComm.CommandText)
                     nRows += oComm.ExecuteNonQuery()
                 End Using
             Next
@@ -140,5 +161,30 @@ Public Class WebDatumDeal
     Public Function DatumFjToFj(ByVal cSourceMm As String, ByVal cConnPara_jh1 As String, ByVal cRelaPath_sou As String, ByVal cTargetMm As String, ByVal cConnPara_jh2 As String, ByVal cRelaPath_tar As String, ByVal nDetail As Integer) As String
         Dim cFjPath As String = Path.Combine(zc_DataPath, "Slwl_fj") & "\"
         Return FileSysOperation(cFjPath & cRelaPath_sou, cFjPath & cRelaPath_tar, nDetail, True)
+    End Function
+End Class
+
+''' <summary>SQL Server's +: joins two texts, adds numbers; Null with anything is Null.</summary>
+<SqliteFunction(Name:="z_Plus", Arguments:=2, FuncType:=FunctionType.Scalar)>
+Public Class z_Plus
+    Inherits SqliteFunction
+
+    Public Overrides Function Invoke(ByVal args() As Object) As Object
+        If IsDBNull(args(0)) OrElse IsDBNull(args(1)) Then Return DBNull.Value
+        If TypeOf args(0) Is String AndAlso TypeOf args(1) Is String Then Return String.Concat(args)
+        If TypeOf args(0) Is Long AndAlso TypeOf args(1) Is Long Then Return CLng(args(0)) + CLng(args(1))
+        Return CDbl(args(0)) + CDbl(args(1))
+    End Function
+End Class
+
+''' <summary>The day of a date as the program writes it (2024-2-5 9:3:0) or types it (2024-2-5), as yyyy-MM-dd; Null for no date.</summary>
+<SqliteFunction(Name:="z_Date", Arguments:=1, FuncType:=FunctionType.Scalar)>
+Public Class z_Date
+    Inherits SqliteFunction
+
+    Public Overrides Function Invoke(ByVal args() As Object) As Object
+        Dim dDay As Date
+        If Not Date.TryParse(args(0).ToString, dDay) Then Return DBNull.Value
+        Return dDay.ToString("yyyy-MM-dd")
     End Function
 End Class
