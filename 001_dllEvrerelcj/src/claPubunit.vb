@@ -27,7 +27,7 @@ Public Class claPubunit
 
         Dim xo1 As New fenveNo.claXmlOper(cPubunitFile)
         z_SetNodeVal(xo1, "/BootNode/cjFontType", cjFontType)
-        z_SetNodeVal(xo1, "/BootNode/cjFontSize", cjFontSize.ToString)
+        z_SetNodeVal(xo1, "/BootNode/cjFontSize", cjFontSize.ToString(Globalization.CultureInfo.InvariantCulture))
         Return xo1.UpdateXmlFile() = ""
     End Function
 

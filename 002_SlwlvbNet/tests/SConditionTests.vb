@@ -38,6 +38,8 @@ Public Class SConditionTests
             Dim oSet As cjSCondition_a = NewSet(oForm)
             Assert.Equal({"全文", "标题", "数量", "文件等级"}, CType(Part(oSet, "CjSCondition1"), dllEvrerel_cj2.cjSCondition).CjComboBox1.Items.Cast(Of String).ToArray())
             Assert.False(Part(oSet, "CjSCondition2").Visible)
+            Dim oCondi1 As Control = Part(oSet, "CjSCondition1")
+            Assert.True(oCondi1.ClientRectangle.Contains(Drawing.Rectangle.Union(Part(oCondi1, "txtJsnr1").Bounds, Part(oCondi1, "chkNot").Bounds)))
 
             Choose(Part(oSet, "CjSCondition1"), "标题", "包含", "ab", "", True)
             CType(Part(oSet, "combCondiRela2"), ComboBox).SelectedIndex = 1

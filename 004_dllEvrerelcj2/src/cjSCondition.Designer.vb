@@ -76,7 +76,7 @@ Partial Class cjSCondition
         'cjSCondition
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
         Me.Controls.Add(Me.CjComboBox1)
         Me.Controls.Add(Me.combJsgx)
         Me.Controls.Add(Me.txtJsnr1)

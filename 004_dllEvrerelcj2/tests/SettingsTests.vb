@@ -58,12 +58,16 @@ Public Class SettingsTests
         Assert.Equal("黑体", claPubunit.cjFontType)
         Assert.Equal(11.0F, claPubunit.cjFontSize)
 
-        ' Saving over the existing files changes their values in place.
+        ' Saving over the existing files changes their values in place, the same in a comma-decimal culture.
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         claPubuni2.MainHeight = 321
         claPubunit.cjFontSize = 10.5F
-        Assert.True(claPubuni2.SavePubunit())
+        Dim lSaved As Boolean = claPubuni2.SavePubunit()
         claPubuni2.MainHeight = 0
         claPubuni2.InitPropValue()
+        Threading.Thread.CurrentThread.CurrentCulture = oCulture
+        Assert.True(lSaved)
         Assert.Equal(321, claPubuni2.MainHeight)
         Assert.Equal(10.5F, claPubunit.cjFontSize)
 

@@ -7,8 +7,8 @@ Public Class SearchForm
 
     Public ReadOnly oTree As New cjTreeEdit With {.Dock = DockStyle.Left, .Width = 150}
     Public ReadOnly oSCondi As New cjSCondition_a With {.Location = New Point(155, 0)}
-    Public ReadOnly oSearch As New Button With {.Text = "检索", .Location = New Point(155, 228)}
-    Public ReadOnly oGrid As New cjGridView With {.Location = New Point(155, 260), .Size = New Size(600, 220)}
+    Public ReadOnly oSearch As New Button With {.Text = "检索"}
+    Public ReadOnly oGrid As New cjGridView With {.Size = New Size(600, 220)}
     Private ReadOnly zo_Wj1b As DataView = Wj1bView()
     Private ReadOnly zo_Proxy As DatumDealProxy.WebDatumDeal
 
@@ -23,6 +23,10 @@ Public Class SearchForm
         Text = claPubuni2.MainCaption
         Size = New Size(claPubuni2.MainWidth, claPubuni2.MainHeight)
         Controls.AddRange(New Control() {oSCondi, oSearch, oGrid, oTree})
+        ' 检索 and the grid go under the room of all five conditions, at the size they scale to; the form grows to hold them.
+        oSearch.Location = New Point(155, oSCondi.Bottom + 4)
+        oGrid.Location = New Point(155, oSearch.Bottom + 8)
+        AutoSize = True
         zo_Proxy = New DatumDealProxy.WebDatumDeal(cUrl)
         z_PutRecords()
 
