@@ -22,12 +22,12 @@ Public Class WebDatumDeal
     ''' <summary>
     ''' SQL Server's forms as SQLite takes them: a + of values outside quoted text joins text and adds numbers
     ''' (z_Plus), and CAST(CONVERT(nvarchar(10), field, 102) AS DateTime) compared with typed dates compares
-    ''' the days of both (z_Date).
+    ''' the days of both (z_Date). Mono.Data.Sqlite finds both functions by their attribute and gives them to every connection.
     ''' </summary>
     Private Shared Function z_ToSqlite(ByVal cSql As String) As String
         cSql = Regex.Replace(cSql, "CAST\(CONVERT\(nvarchar\(10\), (\w+), 102\) AS DateTime\)((?: Between |[<>=]+)'[^']*'(?: and '[^']*')?)",
             Function(m) "z_Date(" & m.Groups(1).Value & ")" & Regex.Replace(m.Groups(2).Value, "'[^']*'", "z_Date($0)"), RegexOptions.IgnoreCase)
-        Return Regex.Replace(cSql, "('[^']*'|[\w.]+)(?:\+('[^']*'|[\w.]+))*",
+        Return Regex.Replace(cSql, "('(?:[^']|'')*'|[\w.]+)(?:\+('(?:[^']|'')*'|[\w.]+))*",
             Function(m)
                 Dim cPlus As String = m.Groups(1).Value
                 For Each oCapture As Capture In m.Groups(2).Captures
