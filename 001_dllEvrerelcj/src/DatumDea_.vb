@@ -88,8 +88,8 @@ Public Class DatumDea_
 
         Dim cYhName As String = "", cAccessMm As String = ""
         z_SplitXxkMm(cXxkMm, cYhName, cAccessMm)
-        Dim cWhere As String = " Where Yhname='" & cYhName & "' and AccessMm='" & cAccessMm & "' and IsForbid_i=0"
-        If selCommandStr.IndexOf(cWhere, StringComparison.CurrentCultureIgnoreCase) < 0 Then Return False
+        Dim cWhere As String = " Where Yhname='" & SqlQuote(cYhName) & "' and AccessMm='" & SqlQuote(cAccessMm) & "' and IsForbid_i=0"
+        If String.Compare(selCommandStr.Substring(nIndex + cField.Length), cWhere, StringComparison.CurrentCultureIgnoreCase) <> 0 Then Return False
 
         Return True
     End Function
@@ -290,7 +290,7 @@ Public Class DatumDea_
         nIndex = selCommandStr.IndexOf(cFlag, StringComparison.CurrentCultureIgnoreCase)
         If nIndex < 0 Then Return False
 
-        If selCommandStr.Substring(nIndex + cFlag.Length + 3, 1) <> " " Then Return False
+        If selCommandStr.Length <> nIndex + cFlag.Length + 3 AndAlso selCommandStr.Substring(nIndex + cFlag.Length + 3, 1) <> " " Then Return False
 
         Return True
     End Function
@@ -302,9 +302,9 @@ Public Class DatumDea_
         Dim nLen1 As Integer = cFlag1.Length + 3
         Dim nLen2 As Integer = cFlag2.Length + 3
         Dim by_return As Boolean = False
-        If selCommandStr.StartsWith(cFlag1, StringComparison.CurrentCultureIgnoreCase) AndAlso selCommandStr(nLen1) = " " Then
+        If selCommandStr.StartsWith(cFlag1, StringComparison.CurrentCultureIgnoreCase) AndAlso (selCommandStr.Length = nLen1 OrElse selCommandStr(nLen1) = " ") Then
             by_return = True
-        ElseIf selCommandStr.StartsWith(cFlag2, StringComparison.CurrentCultureIgnoreCase) AndAlso selCommandStr(nLen2) = " " Then
+        ElseIf selCommandStr.StartsWith(cFlag2, StringComparison.CurrentCultureIgnoreCase) AndAlso (selCommandStr.Length = nLen2 OrElse selCommandStr(nLen2) = " ") Then
             by_return = True
         End If
 
@@ -1001,7 +1001,7 @@ Public Class DatumDea_
             If enXmQx = XmAccessQx.完全 Then
                 bCanOper = True
             ElseIf enXmQx >= 3 Then
-                If cFile.IndexOf("\Slwl_fj\", StringComparison.CurrentCultureIgnoreCase) > 0 Then bCanOper = True
+                If Path.GetFullPath(cFile).Replace("/", "\").IndexOf("\Slwl_fj\", StringComparison.CurrentCultureIgnoreCase) > 0 Then bCanOper = True
             End If
 
             If bCanOper Then

@@ -68,7 +68,7 @@ Public Class modFileSystem
                 Case DatumOperDetail.DeleteFile, DatumOperDetail.CopyFile, _
                     DatumOperDetail.MoveFile, DatumOperDetail.RenameFile
 
-                    CheckHtmChildDir(cSourceF, cTargetF, nDetail, lFlag)
+                    cErr = CheckHtmChildDir(cSourceF, cTargetF, nDetail, lFlag)
             End Select
         Catch ex As Exception
             cErr = ex.Message
@@ -391,7 +391,8 @@ jiancha_ok:
             Try
                 ' Overwriting an html page also deletes its companion folder, because DeleteFile
                 ' carries it along.
-                FileSysOperation(cFPath, "", DatumOperDetail.DeleteFile, True)
+                ' FileSysOperation returns its error rather than throwing it.
+                If FileSysOperation(cFPath, "", DatumOperDetail.DeleteFile, True) <> "" Then Throw New IOException(cFPath)
             Catch ex As Exception
                 MessageBox.Show(cFPath & vbCrLf & "该文件正处于调用状态（请查看打开的窗口），不能被新文件覆盖！", _
                               "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -43,6 +43,10 @@ Public Class FileTests
         Assert.Equal(".files", modFileSystem.GetHtmChildExten(zc_Dir & "\t.html"))
         Assert.Equal("", FileSysOperation(zc_Dir & "\t.html", zc_Dir & "\u.html", DatumOperDetail.CopyFile, True))
         Assert.True(Directory.Exists(zc_Dir & "\u.files"))
+        ' Without overwrite, a companion folder that is already at the target is an error.
+        Directory.CreateDirectory(zc_Dir & "\v_files")
+        File.WriteAllText(zc_Dir & "\v_files\a.png", "v")
+        Assert.NotEqual("", FileSysOperation(cPage, zc_Dir & "\v.htm", DatumOperDetail.CopyFile, False))
         Assert.Equal("", modFileSystem.GetHtmChildWjj(zc_Dir & "\x.txt"))
     End Sub
 
@@ -105,6 +109,8 @@ Public Class FileTests
         Assert.True(File.Exists(cFjDir & "\c.txt"))
         Assert.Null(DatumDea_.z_FjOperat1(XmAccessQx.只读, cFjDir & "\c.txt", DatumOperDetail.DeleteFile))
         Assert.Null(DatumDea_.z_FjOperat1(XmAccessQx.修改, zc_Dir & "\b.txt", DatumOperDetail.DeleteFile))
+        Assert.Null(DatumDea_.z_FjOperat1(XmAccessQx.修改, cFjDir & "\..\..\b.txt", DatumOperDetail.DeleteFile))
+        Assert.True(File.Exists(zc_Dir & "\b.txt"))
         Assert.Null(DatumDea_.z_FjOperat1(XmAccessQx.完全, cFjDir & "\c.txt", DatumOperDetail.CopyFile))
         Assert.Equal("", DatumDea_.z_FjOperat1(XmAccessQx.完全, zc_Dir & "\b.txt", DatumOperDetail.DeleteFile))
         Assert.False(File.Exists(zc_Dir & "\b.txt"))

@@ -41,6 +41,9 @@ Public Class SqlTests
         Assert.False(DatumDea_.z_AccessOk2("li~,~pw", XmAccessQx.只读, cSel))
         Assert.True(DatumDea_.z_AccessOk2("li~,~pw", XmAccessQx.完全, cSel))
         Assert.True(DatumDea_.z_AccessOk2("li~,~pw", XmAccessQx.只读, "Select * From YhCodeB"))
+        ' Only the user's own row: nothing may follow the where clause, and a quote in the name is doubled as SQL needs.
+        Assert.False(DatumDea_.z_AccessOk2("zhang~,~pw", XmAccessQx.只读, cSel & " Or 1=1"))
+        Assert.True(DatumDea_.z_AccessOk2("o'neil~,~pw", XmAccessQx.只读, "Select * From YhCode Where Yhname='o''neil' and AccessMm='pw' and IsForbid_i=0"))
 
         Assert.False(DatumDea_.z_IsOk2(XmAccessQx.只读, "Insert Into wj1_001(a) Values(1)"))
         Assert.True(DatumDea_.z_IsOk2(XmAccessQx.新建, "Insert Into wj1_001(a) Values(1)"))
@@ -53,6 +56,7 @@ Public Class SqlTests
         Assert.True(DatumDea_.z_IsWj1Change(XmAccessQx.修改自建, "Delete From wj1_001 Where a=1"))
         Assert.False(DatumDea_.z_IsWj1Change(XmAccessQx.修改自建, "Update wj1_0012 Set a=1"))
         Assert.False(DatumDea_.z_IsWj1Change(XmAccessQx.修改, "Update wj1_001 Set a=1"))
+        Assert.True(DatumDea_.z_IsWj1Change(XmAccessQx.修改自建, "Delete From wj1_001"))
 
         Assert.Equal("Select a.GroupId From YhCode a Inner Join YhzCode b On a.GroupId=b.GroupId  Where a.Yhname='o''k' and a.AccessMm='p' and a.IsForbid_i=0",
                      DatumDea_.GetGroupId_CommStr("o'k", "p"))
@@ -101,6 +105,7 @@ Public Class SqlTests
         Assert.False(DatumDea_.z_IsWj1Select("Select * From wj1_001 Where 1=2"))
         Assert.False(DatumDea_.z_IsWj1Select("Select * From wj1_001c Where a=1"))
         Assert.False(DatumDea_.z_IsWj1Select("Delete From wj1_001 Where a=1"))
+        Assert.True(DatumDea_.z_IsWj1Select("Select * From wj1_001"))
         Assert.Equal("wj2", DatumDea_.z_GetTbName("Select a From  wj2 Where a=1"))
         Assert.Equal("", DatumDea_.z_GetTbName(Nothing))
         Assert.Equal("", DatumDea_.z_GetTbName("Update wj2 Set a=1"))
