@@ -150,6 +150,7 @@ namespace fenveNo
             {
                 arrName.SetValue(FM[_i].Name, _i);
             }
+            myFont.Dispose();
             return arrName;
         }
 

@@ -22,9 +22,9 @@ namespace fenveNo
             string cPath;
             int nRet = 1;
             // cPFile is treated as a file path; only its directory portion is ensured. A path
-            // without a directory part yields null or empty, and CreateDirectory then throws.
+            // without a directory part yields null or empty, and needs no folder.
             cPath = System.IO.Path.GetDirectoryName(cPFile);
-            if (!(System.IO.Directory.Exists(cPath)))
+            if (!string.IsNullOrEmpty(cPath) && !(System.IO.Directory.Exists(cPath)))
             {
                 System.IO.DirectoryInfo myDir = System.IO.Directory.CreateDirectory(cPath);
                 if (!(myDir.Exists))
@@ -51,13 +51,15 @@ namespace fenveNo
             nRet = 0;
             try
             {
-                // Any exception leaves nRet at 0. The streams are then not closed in that path.
-                System.IO.FileStream fstrm = new System.IO.FileStream(cPFile, System.IO.FileMode.Create, System.IO.FileAccess.Write);
-                System.IO.BinaryWriter bWriter = new System.IO.BinaryWriter(fstrm);
-                bWriter.Write(aBinary);
-                bWriter.Flush();
-                bWriter.Close();
-                fstrm.Close();
+                // Any exception leaves nRet at 0. The stream is closed in that path too.
+                using (System.IO.FileStream fstrm = new System.IO.FileStream(cPFile, System.IO.FileMode.Create, System.IO.FileAccess.Write))
+                {
+                    System.IO.BinaryWriter bWriter = new System.IO.BinaryWriter(fstrm);
+                    bWriter.Write(aBinary);
+                    bWriter.Flush();
+                    bWriter.Close();
+                    fstrm.Close();
+                }
                 nRet = 1;
             }
             catch (System.Exception myEx)
@@ -71,13 +73,15 @@ namespace fenveNo
             byte[] aBinary = null;
             try
             {
-                System.IO.FileStream fstrm = new System.IO.FileStream(cPFile, System.IO.FileMode.Open, System.IO.FileAccess.Read);
-                System.IO.BinaryReader bReder = new System.IO.BinaryReader( fstrm );
-                // The cast to int limits reads to files under 2 GB. A larger length overflows the
-                // cast.
-                aBinary = bReder.ReadBytes((int)fstrm.Length);
-                bReder.Close();
-                fstrm.Close();
+                using (System.IO.FileStream fstrm = new System.IO.FileStream(cPFile, System.IO.FileMode.Open, System.IO.FileAccess.Read))
+                {
+                    System.IO.BinaryReader bReder = new System.IO.BinaryReader( fstrm );
+                    // The cast to int limits reads to files under 2 GB. A larger length overflows the
+                    // cast.
+                    aBinary = bReder.ReadBytes((int)fstrm.Length);
+                    bReder.Close();
+                    fstrm.Close();
+                }
             }
             catch (System.Exception myEx)
             {
