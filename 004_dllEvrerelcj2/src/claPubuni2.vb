@@ -140,7 +140,7 @@ Public Class claPubuni2
     Public Shared Function PutPassWord(ByVal cPassWord As String, ByVal cSjjlj As String) As Boolean
         Dim cPubuni2File As String = cSjjlj & "\Pubuni2.xml"
         If System.IO.File.Exists(cPubuni2File) = False Then
-            Return True
+            If z_CreaPubunitFile(cPubuni2File) <> "" Then Return False
         End If
 
         Dim xo1 As New fenveNo.claXmlOper(cPubuni2File)
@@ -234,7 +234,8 @@ Public Class claPubuni2
 
 
         Catch ex As Exception
-            Dim n As Integer = 0
+            System.Windows.Forms.MessageBox.Show(cPubuni2File & vbCrLf & ex.Message, "claPubuni2.InitPropValue --提示", _
+                System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
         End Try
     End Sub
 

@@ -90,7 +90,7 @@ Public Class SettingsTests
     Public Sub E4_StartPassword()
         Dim cDir As String = NewDataDir()
         Assert.True(claPubuni2.PutPassWord("secret", cDir))
-        Assert.Equal("", claPubuni2.GetPassWord(cDir))
+        Assert.Equal("secret", claPubuni2.GetPassWord(cDir))
 
         claPubuni2.PassWord = ""
         Assert.True(claPubuni2.SavePubunit())
