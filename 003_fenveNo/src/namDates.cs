@@ -16,7 +16,7 @@ namespace fenveNo
         /// </summary>
         public static DateTime StrToDate(string cText)
         {
-            DateTime dTime = new DateTime(599266080000000000);
+            DateTime dTime = new DateTime(1900, 1, 1);
             return StrToDate(cText, dTime, 1);
         }
 
@@ -28,11 +28,7 @@ namespace fenveNo
         public static DateTime StrToDate(string cText, DateTime dTime, int nFlag)
         {
             DateTime tTmp;
-            if (DateTime.TryParse( cText, out tTmp))
-            {
-
-            }
-            else
+            if (!DateTime.TryParse(cText, out tTmp))
             {
                 tTmp = dTime;
                 if (nFlag == 0 && cText.Length > 0)

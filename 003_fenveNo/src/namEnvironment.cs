@@ -53,7 +53,7 @@ namespace fenveNo
             // before any IO. A null path throws here.
             if (cDirectory.Length <= 3)
             {
-                cErrInform = cDirectory + "\r\n\r\n该路径不是完整路径！\r\n需变更路径。"; ;
+                cErrInform = cDirectory + "\r\n\r\n该路径不是完整路径！\r\n需变更路径。";
                 return cErrInform;
             }
             // The trailing backslash is stripped so that the GetFullPath comparison below matches
@@ -66,7 +66,7 @@ namespace fenveNo
             {
                 if (System.IO.Path.GetFullPath(cDirectory) != cDirectory)
                 {
-                    cErrInform = cDirectory + "\r\n\r\n该路径不是完整或有效的路径！\r\n需变更路径。"; ;
+                    cErrInform = cDirectory + "\r\n\r\n该路径不是完整或有效的路径！\r\n需变更路径。";
                     return cErrInform;
                 }
             }
@@ -74,7 +74,7 @@ namespace fenveNo
             {
                 // GetFullPath throws on illegal path characters. The message lists the characters
                 // from z_GetInValidDir.
-                cErrInform = cDirectory + "\r\n\r\n该路径包含无效字符！，需变更路径。\r\n\r\n注：不能包含以下字符：\r\n" + z_GetInValidDir(); ;
+                cErrInform = cDirectory + "\r\n\r\n该路径包含无效字符！，需变更路径。\r\n\r\n注：不能包含以下字符：\r\n" + z_GetInValidDir();
                 return cErrInform;
             }
             bool lRet = true;
@@ -144,11 +144,10 @@ namespace fenveNo
             FontFamily[] FM;
             FM = myFont.Families;
             // One slot per installed font family, in the order the collection returns them.
-            string[] arrName = new string[FM.Length - 1 + 1];
-            int _nLen = FM.Length - 1;
-            for (int _i = 0; _i <= _nLen; _i++)
+            string[] arrName = new string[FM.Length];
+            for (int _i = 0; _i < FM.Length; _i++)
             {
-                arrName.SetValue(FM[_i].Name, _i);
+                arrName[_i] = FM[_i].Name;
             }
             myFont.Dispose();
             return arrName;
@@ -169,7 +168,7 @@ namespace fenveNo
         {
             // Hex of nValue followed by a random 0-999 suffix, keeping the last 18 characters.
             // Uniqueness is probabilistic, not guaranteed.
-            string cStr = cStr = Conversion.Hex(nValue);
+            string cStr = Conversion.Hex(nValue);
             cStr += Convert.ToInt32(Conversion.Int(VBMath.Rnd() * 1000)).ToString();
             if (cStr.Length > 18)
             {
@@ -189,11 +188,11 @@ namespace fenveNo
         public static long UniqueLong()
         {
             string cStr;
-            DateTime nDtime = DateAndTime.Now;
-            DateTime nDtm = new DateTime(2001, 1, 1, 0, 0, 0, 100);
+            DateTime dNow = DateAndTime.Now;
+            DateTime dBase = new DateTime(2001, 1, 1, 0, 0, 0, 100);
             // Concatenates the tick distance from the fixed epoch with a random 0-99 suffix. The
             // last 18 digits are kept so the result fits in Int64, whose maximum has 19 digits.
-            cStr = Math.Abs(nDtime.Ticks - nDtm.Ticks) + Conversion.Int(VBMath.Rnd() * 100).ToString();
+            cStr = Math.Abs(dNow.Ticks - dBase.Ticks) + Conversion.Int(VBMath.Rnd() * 100).ToString();
             if (cStr.Length > 18)
             {
                 cStr = cStr.Substring(cStr.Length - 18);
@@ -203,11 +202,11 @@ namespace fenveNo
 
         public static long UniqueLong_1()
         {
-            DateTime nDtime = DateAndTime.Now;
-            DateTime nDtm = new DateTime(2001, 1, 1, 0, 0, 0, 100);
+            DateTime dNow = DateAndTime.Now;
+            DateTime dBase = new DateTime(2001, 1, 1, 0, 0, 0, 100);
             // Deterministic tick distance. Two calls within the same clock tick return the same
             // value.
-            long nVar = Math.Abs(nDtime.Ticks - nDtm.Ticks);
+            long nVar = Math.Abs(dNow.Ticks - dBase.Ticks);
             return nVar;
         }
 

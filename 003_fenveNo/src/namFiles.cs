@@ -75,11 +75,11 @@ namespace fenveNo
             {
                 using (System.IO.FileStream fstrm = new System.IO.FileStream(cPFile, System.IO.FileMode.Open, System.IO.FileAccess.Read))
                 {
-                    System.IO.BinaryReader bReder = new System.IO.BinaryReader( fstrm );
+                    System.IO.BinaryReader bReader = new System.IO.BinaryReader( fstrm );
                     // The cast to int limits reads to files under 2 GB. A larger length overflows the
                     // cast.
-                    aBinary = bReder.ReadBytes((int)fstrm.Length);
-                    bReder.Close();
+                    aBinary = bReader.ReadBytes((int)fstrm.Length);
+                    bReader.Close();
                     fstrm.Close();
                 }
             }
@@ -146,17 +146,13 @@ namespace fenveNo
             {
                 return nRet;
             }
-            int _nLen = 0;
-            int _i;
-
             int nLen;
             int nRet2 = 0;
             nLen = cBinStr.Length;
             if (nLen > 0)
             {
-                byte[] aByte = new byte[nLen - 1 + 1];
-                _nLen = nLen - 1;
-                for (_i = 0; _i <= _nLen; _i++)
+                byte[] aByte = new byte[nLen];
+                for (int _i = 0; _i < nLen; _i++)
                 {
                     // Each char must be a single byte, 0-255, as produced by FileToBinStr. A wider
                     // char overflows the checked cast and the exception propagates to the caller.
@@ -179,7 +175,7 @@ namespace fenveNo
                 int nLen;
                 StringBuilder msbr = new StringBuilder();
                 nLen = aBinary.Length;
-                for (int i = 0, loopTo = nLen - 1; i <= loopTo; i++)
+                for (int i = 0; i < nLen; i++)
                 {
                     // Maps each byte to the char with the same code, 0-255, so BinStrToFile can
                     // reverse it losslessly.
@@ -200,25 +196,24 @@ namespace fenveNo
                 return false;
             }
 
-            string cTmep;
+            string cTemp;
             string cStrErr = cFName + "\r\n不符合命名规范：\r\n";
 
             if (nFlag == 0)
             {
-                cTmep = namEnvironment.z_GetInValidFNmae();
-                cStrErr = cStrErr + "文件夹或文件名称不能含有以下字符！\r\n" + cTmep;
+                cTemp = namEnvironment.z_GetInValidFNmae();
+                cStrErr = cStrErr + "文件夹或文件名称不能含有以下字符！\r\n" + cTemp;
             }
             else
             {
-                cTmep = namEnvironment.z_GetInValidDir();
+                cTemp = namEnvironment.z_GetInValidDir();
                 // The message lists ':' as invalid for paths, but the check itself uses only
                 // z_GetInValidDir's characters.
-                cStrErr = cStrErr + "文件夹路径不能含有以下字符！\r\n" + cTmep + ":";
+                cStrErr = cStrErr + "文件夹路径不能含有以下字符！\r\n" + cTemp + ":";
             }
-            int _nLen = cTmep.Length - 1;
-            for (int _i = 0; _i <= _nLen; _i++)
+            for (int _i = 0; _i < cTemp.Length; _i++)
             {
-                string cStr = Convert.ToString(cTmep[_i]);
+                string cStr = Convert.ToString(cTemp[_i]);
                 if (cFName.IndexOf(cStr) >= 0)
                 {
                     if (lErrMsg)
@@ -354,7 +349,7 @@ namespace fenveNo
                     // The id is the last-write time measured from a fixed base, in 100 ns units,
                     // joined to the byte length. For example "123456789_2048". It changes whenever
                     // content time or size changes.
-                    DateTime dTime = new DateTime(630822852610000000);
+                    DateTime dTime = new DateTime(2000, 1, 1, 1, 1, 1);
                     cRet = ((mTime.ToFileTime() - dTime.ToFileTime())).ToString();
                     cRet = cRet + "_" + (Convert.ToString(myFile.Length));
                 }
@@ -378,8 +373,7 @@ namespace fenveNo
             {
                 return;
             }
-            int _nLen = arrFile.Length - 1;
-            for (int _i = 0; _i <= _nLen; _i++)
+            for (int _i = 0; _i < arrFile.Length; _i++)
             {
                 int nt = z_ChecFileFree(arrFile[_i]);
                 if (nt == 1)
@@ -428,9 +422,9 @@ namespace fenveNo
             }
             else
             {
-                DialogResult cAnwser;
-                cAnwser = System.Windows.Forms.MessageBox.Show(cFile + "\r\n当前文件正被使用，需先关闭该文件！。\r\n\r\n注：请查看屏幕底部状态栏，关闭该文件的编辑窗口后，再按本对话框的‘确认’键。\r\n", "提示", MessageBoxButtons.OKCancel);
-                if (cAnwser == DialogResult.OK)
+                DialogResult nAnswer;
+                nAnswer = System.Windows.Forms.MessageBox.Show(cFile + "\r\n当前文件正被使用，需先关闭该文件！。\r\n\r\n注：请查看屏幕底部状态栏，关闭该文件的编辑窗口后，再按本对话框的‘确认’键。\r\n", "提示", MessageBoxButtons.OKCancel);
+                if (nAnswer == DialogResult.OK)
                 {
                     nRet = 1;
                 }
