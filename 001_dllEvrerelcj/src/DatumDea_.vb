@@ -22,9 +22,9 @@ Public Class DatumDea_
     ''' <remarks></remarks>
     Public Shared Sub z_SplitXxkMm(ByVal cXxkMm As String, ByRef cYhName As String, ByRef cAccessMm As String)
 
-        cYhName = GetFgfLeft(cXxkMm, "~,~")
-        Dim cRem As String = GetFgfRight(cXxkMm, "~,~")
-        cAccessMm = GetFgfLeft(cRem, "~,~")
+        cYhName = GetFgfLeft(cXxkMm, confgf)
+        Dim cRem As String = GetFgfRight(cXxkMm, confgf)
+        cAccessMm = GetFgfLeft(cRem, confgf)
 
     End Sub
 
@@ -40,12 +40,12 @@ Public Class DatumDea_
         Dim retu_s As String = Nothing
         Select Case nFlag
             Case 1
-                retu_s = GetFgfLeft(cXxkMm, "~,~")
+                retu_s = GetFgfLeft(cXxkMm, confgf)
             Case 2
-                Dim cRem As String = GetFgfRight(cXxkMm, "~,~")
-                retu_s = GetFgfLeft(cRem, "~,~")
+                Dim cRem As String = GetFgfRight(cXxkMm, confgf)
+                retu_s = GetFgfLeft(cRem, confgf)
             Case Else
-                retu_s = GetLastFgfRight(cXxkMm, "~,~")
+                retu_s = GetLastFgfRight(cXxkMm, confgf)
         End Select
 
         Return retu_s
@@ -64,7 +64,7 @@ Public Class DatumDea_
             Case Enums.ServerPara.ServerId
                 Dim cZchm1 As String = claZchm.GetZCHM1()
                 Dim bIsRegist As Boolean = claZchm.IsRegist()
-                Return cZchm1 & "~,~" & bIsRegist.ToString
+                Return cZchm1 & confgf & bIsRegist.ToString
 
             Case Enums.ServerPara.GetFileSize
                 Return GetFileSize(cPara1)
@@ -152,15 +152,15 @@ Public Class DatumDea_
     Public Shared Function z_GroupIdToXxkQx(ByVal cGroupId As String) As Enums.XxkAccessQx
         If cGroupId Is Nothing Then Return XxkAccessQx.无
         Select Case cGroupId
-            Case "_0123456781"
+            Case conGroupId_zd
                 Return XxkAccessQx.只读
-            Case "_0123456782"
+            Case conGroupId_xj
                 Return XxkAccessQx.新建
-            Case "_0123456783"
+            Case conGroupId_zj
                 Return XxkAccessQx.修改自建
-            Case "_0123456784"
+            Case conGroupId_xg
                 Return XxkAccessQx.修改
-            Case "_0123456789"
+            Case conGroupId_wq
                 Return XxkAccessQx.完全
             Case Else
                 Return XxkAccessQx.自定义
@@ -281,7 +281,7 @@ Public Class DatumDea_
 
 
         ''查询条件不能为:" Where 1=2",即不能为查询一空表
-        Dim cFlag As String = " Where 1=2"
+        Dim cFlag As String = conWhereFalse
         Dim nIndex As Integer = selCommandStr.IndexOf(cFlag, StringComparison.CurrentCultureIgnoreCase)
         If nIndex > 0 Then Return False
 
@@ -601,7 +601,7 @@ Public Class DatumDea_
 
         Dim cFlfw As String, j_loop As Integer
         If cCurWjfl = "" Then
-            retu_s = cWjfl & "<>'zzzzzz'"
+            retu_s = cWjfl & "<>'" & conFzlWjfl & "'"
             If Not cFlfw_A Is Nothing AndAlso cFlfw_A.Length > 0 Then
                 For j_loop = 0 To cFlfw_A.Length - 1
                     cFlfw = "," & SqlQuote(cFlfw_A(j_loop))
@@ -797,20 +797,19 @@ Public Class DatumDea_
     ''' <remarks></remarks>
     Public Shared Function z_GetJstjVal(ByVal cJstj_jh As String, ByRef nJstj1 As Integer, ByRef cJszd1 As String, ByRef nJsgx1 As Integer, ByRef cJsnr1 As String, ByRef cJsnr2 As String) As Boolean
         Dim by_return As Boolean = True
-        Dim cFgf As String = "~,~"
         Try
             Dim cRem As String = cJstj_jh
-            nJstj1 = Val(GetFgfLeft(cRem, cFgf))
-            cRem = GetFgfRight(cRem, cFgf)
-            cJszd1 = GetFgfLeft(cRem, cFgf)
+            nJstj1 = Val(GetFgfLeft(cRem, confgf))
+            cRem = GetFgfRight(cRem, confgf)
+            cJszd1 = GetFgfLeft(cRem, confgf)
 
-            cRem = GetFgfRight(cRem, cFgf)
-            nJsgx1 = Val(GetFgfLeft(cRem, cFgf))
-            cRem = GetFgfRight(cRem, cFgf)
-            cJsnr1 = GetFgfLeft(cRem, cFgf)
+            cRem = GetFgfRight(cRem, confgf)
+            nJsgx1 = Val(GetFgfLeft(cRem, confgf))
+            cRem = GetFgfRight(cRem, confgf)
+            cJsnr1 = GetFgfLeft(cRem, confgf)
 
-            If cRem.IndexOf(cFgf) >= 0 Then
-                cJsnr2 = GetFgfRight(cRem, cFgf)
+            If cRem.IndexOf(confgf) >= 0 Then
+                cJsnr2 = GetFgfRight(cRem, confgf)
             Else
                 cJsnr2 = ""
             End If
@@ -852,7 +851,6 @@ Public Class DatumDea_
     ''' <returns>多个文件名以vbCrLf分隔</returns>
     ''' <remarks></remarks>
     Public Shared Function GetRelaFiles(ByVal cSourcePath As String, ByVal nFlag As Integer) As String
-        Dim cFgf As String = "~,~"
         Dim cFiles_ejml As String = ""
         If Not Directory.Exists(cSourcePath) Then Return cFiles_ejml
 
@@ -873,7 +871,7 @@ Public Class DatumDea_
                 bigDate = File.GetCreationTime(cFile)
                 slwlDate = File.GetLastWriteTime(cFile)
                 dataDate = IIf(bigDate > slwlDate, bigDate, slwlDate)
-                cFiles_ejml &= cFile.Substring(nIndex_file) & cFgf & DateToStr_s(dataDate) & vbCrLf
+                cFiles_ejml &= cFile.Substring(nIndex_file) & confgf & DateToStr_s(dataDate) & vbCrLf
             Next
         End If
 
@@ -984,13 +982,13 @@ Public Class DatumDea_
 
         ''(21 :(文件)删除到回收站,22 :(文件)剪切到回收站,27 :文件夹删除到回收站,28 :文件夹剪切到回收站)
         If nDetail >= 21 AndAlso nDetail <= 22 OrElse nDetail >= 27 AndAlso nDetail <= 28 Then
-            Dim nIndex As Integer = cFjOper_jh.IndexOf("~,~")
+            Dim nIndex As Integer = cFjOper_jh.IndexOf(confgf)
             ''待操作文件
             Dim cFile As String, cDataTime As String
 
             If nIndex >= 0 Then
-                cFile = GetFgfLeft(cFjOper_jh, "~,~")
-                cDataTime = GetFgfRight(cFjOper_jh, "~,~")
+                cFile = GetFgfLeft(cFjOper_jh, confgf)
+                cDataTime = GetFgfRight(cFjOper_jh, confgf)
             Else
                 cFile = cFjOper_jh
                 cDataTime = ""

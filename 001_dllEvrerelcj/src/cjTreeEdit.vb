@@ -34,8 +34,8 @@ Public Class cjTreeEdit
                 cNodeName = "FL" & cwjfl
                 ' An empty code gives the root "FL". The code "zzzzzz" sits beside the root at top
                 ' level, and nFlag = 1 leaves it out.
-                If cwjfl.Length = 0 OrElse cwjfl = "zzzzzz" Then
-                    If nFlag = 1 AndAlso cwjfl = "zzzzzz" Then Continue For
+                If cwjfl.Length = 0 OrElse cwjfl = conFzlWjfl Then
+                    If nFlag = 1 AndAlso cwjfl = conFzlWjfl Then Continue For
                     Me.Nodes.Add(cNodeName, cwjflmc)
                 Else
                     BNode = Me.z_GetPareNode(cNodeName)
@@ -109,7 +109,7 @@ Public Class cjTreeEdit
     End Function
     Private Function z_GetNode(ByVal cNodName As String) As TreeNode
         ' These two names hang at top level, not under "FL".
-        If cNodName.ToUpper = "FL" OrElse cNodName.ToUpper = "FLzzzzzz".ToUpper Then
+        If cNodName.ToUpper = "FL" OrElse cNodName.ToUpper = ("FL" & conFzlWjfl).ToUpper Then
             Return Me.Nodes(cNodName)
         End If
         Dim oBNode As TreeNode = Me.Nodes("FL")
