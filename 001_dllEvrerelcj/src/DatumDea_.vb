@@ -11,7 +11,7 @@ Imports System.ComponentModel
 
 Public Class DatumDea_
 
-#Region "基本分割}"
+#Region "基本分割"
 
     ''' <summary>
     ''' 分割密码
@@ -126,7 +126,7 @@ Public Class DatumDea_
 
 #Region "用户密码相关"
 
-#Region "用户密码及相关}"
+#Region "用户密码及相关"
     Public Shared Function z_XxkMmCahnge(ByVal cXxkMm_old As String, ByVal cAccessMm_new As String) As String
         Dim cYhName_old As String = "", cAccessMm_old As String = ""
         z_SplitXxkMm(cXxkMm_old, cYhName_old, cAccessMm_old)
@@ -353,17 +353,17 @@ Public Class DatumDea_
 #Region "wj1_的条件设置"
     Public Shared Function GetWj1SqlComm_tj(ByRef cSelComm_tj As String, ByVal oWj1bView As DataView, ByVal cBmc As String, ByVal nJstj1 As Integer, ByVal cJszd1 As String, ByVal nJsgx1 As Integer, ByVal cJsnr1 As String, ByVal cJsnr2 As String) As Boolean
         If nJstj1 <= 0 Then Return False
-        Dim cTbName As String = GetWj1SqlComm_1(oWj1bView, cBmc, cJszd1, nJsgx1, cJsnr1, cJsnr2)
-        If cTbName = "" Then Return True
+        Dim cSelComm_1 As String = GetWj1SqlComm_1(oWj1bView, cBmc, cJszd1, nJsgx1, cJsnr1, cJsnr2)
+        If cSelComm_1 = "" Then Return True
         If cSelComm_tj = "" Then
-            cSelComm_tj = cTbName
+            cSelComm_tj = cSelComm_1
         Else
             If nJstj1 = 1 Then
-                cSelComm_tj &= " OR " & cTbName
+                cSelComm_tj &= " OR " & cSelComm_1
             ElseIf nJstj1 = 2 Then
-                cSelComm_tj &= " AND " & cTbName
+                cSelComm_tj &= " AND " & cSelComm_1
             ElseIf nJstj1 = 3 Then
-                cSelComm_tj = "(" & cSelComm_tj & " OR " & cTbName & ")"
+                cSelComm_tj = "(" & cSelComm_tj & " OR " & cSelComm_1 & ")"
             End If
         End If
 
@@ -654,28 +654,28 @@ Public Class DatumDea_
 
 #Region "各sql语句的生成"
     Public Shared Function GetWj1SqlComm_00(ByVal enSjkType As Enums.SjkTYpe, ByVal cWj1Name1 As String, ByVal cFieldList1 As String, ByVal cWher_sql As String, ByVal cSortFd_jh As String, ByVal nStart As Integer, ByVal nEnd As Integer) As String
-        Dim struGridSort As struGridSort = BpxzdToSort(cSortFd_jh)
+        Dim oSort As struGridSort = BpxzdToSort(cSortFd_jh)
 
-        If struGridSort.cColName <> "" AndAlso cFieldList1.Trim <> "*" Then
-            Dim cColWith1 As String = " " & struGridSort.cColName & ","
+        If oSort.cColName <> "" AndAlso cFieldList1.Trim <> "*" Then
+            Dim cColWith1 As String = " " & oSort.cColName & ","
             Dim cColWith2 As String = " " & cFieldList1.Trim & ","
             If cColWith2.IndexOf(cColWith1, StringComparison.CurrentCultureIgnoreCase) < 0 Then
-                struGridSort.cColName = ""
+                oSort.cColName = ""
             End If
         End If
 
 
         Dim cOrderBy As String
-        If struGridSort.cColName = "" Then
+        If oSort.cColName = "" Then
             If cWj1Name1.Substring(cWj1Name1.Length - 1).ToUpper = "C" Then
                 cOrderBy = "uniquekey DESC"
             Else
                 cOrderBy = "rqsj DESC"
             End If
-        ElseIf struGridSort.nSortDirection = ListSortDirection.Ascending Then
-            cOrderBy = struGridSort.cColName & " ASC"
+        ElseIf oSort.nSortDirection = ListSortDirection.Ascending Then
+            cOrderBy = oSort.cColName & " ASC"
         Else
-            cOrderBy = struGridSort.cColName & " DESC"
+            cOrderBy = oSort.cColName & " DESC"
         End If
 
 
@@ -686,16 +686,16 @@ Public Class DatumDea_
             cIdxFd = "RQSJ"
         End If
 
-        Dim cLimitLen As Integer = nEnd - nStart + 1
-        Dim cTopSql As String = GetTopSqlComm(enSjkType, cLimitLen)
+        Dim nLimitLen As Integer = nEnd - nStart + 1
+        Dim cTopSql As String = GetTopSqlComm(enSjkType, nLimitLen)
 
         If nStart = 1 Then
             Return "Select " & cTopSql & " " & cFieldList1 & " From " & cWj1Name1 & " Where " & cWher_sql & " ORDER BY " & cOrderBy
         End If
 
         Dim cTopIdSql As String = GetTopSqlComm(enSjkType, nStart - 1)
-        Dim cPaixuSql10 As String = "Select " & cTopIdSql & " " & cIdxFd & " From " & cWj1Name1 & " Where " & cWher_sql & " ORDER BY " & cOrderBy
-        Return "Select " & cTopSql & " " & cFieldList1 & " From " & cWj1Name1 & " Where " & cWher_sql & " AND (" & cIdxFd & " NOT IN (" & cPaixuSql10 & ")) ORDER BY " & cOrderBy
+        Dim cPaixuSql As String = "Select " & cTopIdSql & " " & cIdxFd & " From " & cWj1Name1 & " Where " & cWher_sql & " ORDER BY " & cOrderBy
+        Return "Select " & cTopSql & " " & cFieldList1 & " From " & cWj1Name1 & " Where " & cWher_sql & " AND (" & cIdxFd & " NOT IN (" & cPaixuSql & ")) ORDER BY " & cOrderBy
 
     End Function
     ''' <summary>
@@ -726,16 +726,16 @@ Public Class DatumDea_
     Public Shared Function z_RqsjEncry(ByVal cRqsj As String, ByVal nWjnrQx As Integer) As String
         Dim cRqsj_retu As String
         Try
-            Dim R1 As Long = 9
+            Dim nDivisor As Long = 9
             Dim cFlagChar As Char = "D"c
-            Dim stroj0 As String = cFlagChar & cRqsj.Substring(5)
+            Dim cHexStr As String = cFlagChar & cRqsj.Substring(5)
 
-            Dim mn_mn As Long = Convert.ToInt64(stroj0, 16)
-            Dim mn_qh As Long, mn_yu As Long
-            mn_qh = Math.DivRem(mn_mn, R1, mn_yu)
-            Dim nextChar As String = mn_qh.ToString & mn_yu.ToString
+            Dim nHexVal As Long = Convert.ToInt64(cHexStr, 16)
+            Dim nQuotient As Long, nRemainder As Long
+            nQuotient = Math.DivRem(nHexVal, nDivisor, nRemainder)
+            Dim cDecStr As String = nQuotient.ToString & nRemainder.ToString
 
-            Dim str16 As String = Hex(Val(nextChar))
+            Dim str16 As String = Hex(Val(cDecStr))
 
             cRqsj_retu = cRqsj.Substring(0, 5) & str16 & "_" & nWjnrQx.ToString
 
@@ -778,7 +778,7 @@ Public Class DatumDea_
             Dim cVal As String = oWj1Row.Item(cSx_zd).ToString.Trim
             If cVal.Length > oRow.Item("sx_cd") Then
                 oWj1Row.Item(cSx_zd) = cVal.Substring(0, oRow.Item("sx_cd"))
-                If IsCutCount = False Then IsCutCount = True
+                IsCutCount = True
             End If
         Next
         Return IsCutCount
@@ -865,13 +865,13 @@ Public Class DatumDea_
                 cFiles_ejml &= cFile.Substring(nIndex_file) & vbCrLf
             Next
         Else
-            Dim bigDate As Date, slwlDate As Date, dataDate As Date
+            Dim dCreate As Date, dWrite As Date, dLater As Date
             For i_loop As Integer = 0 To cFiles.Length - 1
                 cFile = cFiles(i_loop)
-                bigDate = File.GetCreationTime(cFile)
-                slwlDate = File.GetLastWriteTime(cFile)
-                dataDate = IIf(bigDate > slwlDate, bigDate, slwlDate)
-                cFiles_ejml &= cFile.Substring(nIndex_file) & confgf & DateToStr_s(dataDate) & vbCrLf
+                dCreate = File.GetCreationTime(cFile)
+                dWrite = File.GetLastWriteTime(cFile)
+                dLater = If(dCreate > dWrite, dCreate, dWrite)
+                cFiles_ejml &= cFile.Substring(nIndex_file) & confgf & DateToStr_s(dLater) & vbCrLf
             Next
         End If
 
