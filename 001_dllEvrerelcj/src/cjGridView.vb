@@ -94,7 +94,7 @@ Public Class cjGridView
     ''' must be a DataView.
     ''' </summary>
     Public Function z_SelectedDel(ByVal cZdmc As String, ByVal nTypCode As TypeCode) As String
-        Dim cInDex As String = IIf(nTypCode = TypeCode.String, "'", "")
+        Dim cQuote As String = If(nTypCode = TypeCode.String, "'", "")
         Dim oDelRows() As DataGridViewRow
         Dim cOut As String = Nothing
         If Me.SelectedRows.Count <= 0 Then Return Nothing
@@ -108,11 +108,11 @@ Public Class cjGridView
         For Each oRow In Me.SelectedRows
             oRowVew = CType(oRow.DataBoundItem, DataRowView)
             Dim cVal As String = oRowVew(cZdmc).ToString.Trim
-            If cInDex = "'" Then cVal = cVal.Replace("'", "''")
+            If cQuote = "'" Then cVal = cVal.Replace("'", "''")
             If cOut Is Nothing Then
-                cOut = cInDex & cVal & cInDex
+                cOut = cQuote & cVal & cQuote
             Else
-                cOut = cOut & "," & cInDex & cVal & cInDex
+                cOut = cOut & "," & cQuote & cVal & cQuote
             End If
             NDelRow += 1
             oDelRows(NDelRow) = oRow
@@ -130,19 +130,16 @@ Public Class cjGridView
     Public Sub z_SelectedDel()
         If Me.SelectedRows.Count <= 0 Then Return
         Dim ncount As Integer = Me.SelectedRows.Count - 1
-        Dim oRowVew As DataRowView
         Dim oDelRows(ncount) As DataGridViewRow
         Dim NDelRow As Integer = -1
-        Dim oRows As System.Windows.Forms.DataGridViewRow, n As Integer
-        For Each oRows In Me.SelectedRows
-            oRowVew = CType(oRows.DataBoundItem, DataRowView)
+        Dim oRow As System.Windows.Forms.DataGridViewRow, n As Integer
+        For Each oRow In Me.SelectedRows
             NDelRow += 1
-            oDelRows(NDelRow) = oRows
+            oDelRows(NDelRow) = oRow
         Next
         ' DataSource must be a DataView.
         Dim oDtTable As DataTable = CType(Me.DataSource, DataView).Table
-        Dim nstart As Integer = 0
-        For n = nstart To ncount
+        For n = 0 To ncount
             Me.Rows.Remove(oDelRows(n))
         Next
         oDtTable.AcceptChanges()

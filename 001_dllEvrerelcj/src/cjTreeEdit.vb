@@ -78,10 +78,10 @@ Public Class cjTreeEdit
     End Sub
     Private Sub z_ExpanChi(ByVal oNod0 As TreeNode, ByVal nExpaChi As Integer)
         ' This is the code length, the node name without "FL".
-        Dim nDate As Integer = oNod0.Name.Length - 2
+        Dim nCodeLen As Integer = oNod0.Name.Length - 2
         ' With nExpaChi = 1, "FL" (code length 0) expands because 2 > 0, but "FL01" (code length
         ' 2) does not, because 2 > 2 is false. This leaves nExpaChi levels open.
-        If nExpaChi * zn_fcLen > nDate Then
+        If nExpaChi * zn_fcLen > nCodeLen Then
             oNod0.Expand()
             If Not oNod0.Nodes Is Nothing AndAlso oNod0.Nodes.Count > 0 Then
                 Dim BNode As TreeNode
@@ -126,7 +126,6 @@ Public Class cjTreeEdit
                 Return z_GetNode(oBNod0, cNodName)
             End If
         Catch ex As Exception
-            Dim n As Integer = 0
         End Try
         Return Nothing
     End Function

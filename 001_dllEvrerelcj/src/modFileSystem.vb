@@ -141,22 +141,22 @@ Public Class modFileSystem
         Dim siRight As String = ">"
         Dim lPass As Boolean
         Dim nLeft, nRight As Integer
-        Dim nXaosi_i As Integer
+        Dim nTimes As Integer
         Dim cJg As String
 LoadOk:
         nLeft = -1
-        nXaosi_i = 0
+        nTimes = 0
         Do
-            nXaosi_i = nXaosi_i + 1
-            nLeft = fenveNo.namStrings.AtC(siLeft, cStri, nXaosi_i)
+            nTimes = nTimes + 1
+            nLeft = fenveNo.namStrings.AtC(siLeft, cStri, nTimes)
             ' Only a "<" followed by an ASCII letter opens a tag here. Closing tags and comments
             ' ("</", "<!") are copied unchanged.
             If nLeft < 0 Then Exit Do
-            Dim nJgsz As Char
-            nJgsz = CChar(cStri.Substring(nLeft + 1, 1))
-            If Asc(nJgsz) >= Asc("A") And Asc(nJgsz) <= Asc("Z") Then
+            Dim cNextChar As Char
+            cNextChar = CChar(cStri.Substring(nLeft + 1, 1))
+            If Asc(cNextChar) >= Asc("A") And Asc(cNextChar) <= Asc("Z") Then
                 GoTo jiancha_ok
-            ElseIf Asc(nJgsz) >= Asc("a") And Asc(nJgsz) <= Asc("z") Then
+            ElseIf Asc(cNextChar) >= Asc("a") And Asc(cNextChar) <= Asc("z") Then
                 GoTo jiancha_ok
             End If
         Loop
@@ -249,24 +249,24 @@ jiancha_ok:
     Public Shared Function GetRelaFiles(ByVal cDirPath As String, ByVal cSearch As String, ByVal nSearOption As SearchOption) As Array
         ' Returns Nothing when cDirPath does not exist. Otherwise it returns paths relative to
         ' cDirPath.
-        Dim aProjects() As String
+        Dim aFiles() As String
         Dim nLen As Integer
 
-        aProjects = Nothing
+        aFiles = Nothing
         If Directory.Exists(cDirPath) Then
-            aProjects = Directory.GetFiles(cDirPath, cSearch, nSearOption)
-            If Not (aProjects Is Nothing) AndAlso aProjects.Length > 0 Then
+            aFiles = Directory.GetFiles(cDirPath, cSearch, nSearOption)
+            If Not (aFiles Is Nothing) AndAlso aFiles.Length > 0 Then
                 ' Expects cDirPath without a trailing backslash. For "C:\d", nLen = 5 and
                 ' "C:\d\sub\a.txt" becomes "sub\a.txt".
                 nLen = (cDirPath & "\").Length
-                For nix As Integer = 0 To aProjects.Length - 1
+                For nix As Integer = 0 To aFiles.Length - 1
                     '如果有指定目录，则将指定目录去掉，只返回它的下级路径树
-                    aProjects(nix) = aProjects(nix).Substring(nLen)
+                    aFiles(nix) = aFiles(nix).Substring(nLen)
                 Next
             End If
         End If
 
-        GetRelaFiles = aProjects
+        GetRelaFiles = aFiles
 
     End Function
 
@@ -293,18 +293,18 @@ jiancha_ok:
 
         ' Returns the full companion folder path, or "" when the file is not html or has no
         ' companion folder. "G:\x\p.htm" gives "G:\x\p_files".
-        Dim cExtention As String
+        Dim cExtension As String
         Dim cReturn As String
 
         cReturn = ""
-        cExtention = IO.Path.GetExtension(cHtmFile)
+        cExtension = IO.Path.GetExtension(cHtmFile)
 
-        If GetFileType(cExtention) <> FileType.Html Then Return cReturn
+        If GetFileType(cExtension) <> FileType.Html Then Return cReturn
 
-        Dim cHtmChidExten As String
+        Dim cHtmChildExten As String
 
-        cHtmChidExten = GetHtmChildExten(cHtmFile)
-        If Not (cHtmChidExten Is Nothing) AndAlso cHtmChidExten <> "" Then
+        cHtmChildExten = GetHtmChildExten(cHtmFile)
+        If Not (cHtmChildExten Is Nothing) AndAlso cHtmChildExten <> "" Then
             Dim cWjj As String
             Dim cWjjPath As String
             Dim cWjjName As String
@@ -312,7 +312,7 @@ jiancha_ok:
             cWjjPath = Path.GetDirectoryName(cHtmFile)
             cWjjName = Path.GetFileNameWithoutExtension(cHtmFile)
 
-            cWjj = cWjjPath & "\" & cWjjName & cHtmChidExten
+            cWjj = cWjjPath & "\" & cWjjName & cHtmChildExten
             cReturn = cWjj
         End If
 
@@ -329,7 +329,7 @@ jiancha_ok:
 
         ' Checks "_files" before ".files" and returns the first one that exists, or "". The file's
         ' own type is not checked here.
-        Dim cFile, cExtension As String
+        Dim cFile, cChildWjj As String
         Dim cReturn As String
         Dim cWjjList() As String
         Dim cWjj As String
@@ -341,8 +341,8 @@ jiancha_ok:
         '检查目录
         For Each cWjj In cWjjList
             '伴生目录示例：G:\100928-LH-InfoManager.files
-            cExtension = cFile & cWjj
-            If Directory.Exists(cExtension) Then
+            cChildWjj = cFile & cWjj
+            If Directory.Exists(cChildWjj) Then
                 cReturn = cWjj
                 Exit For
             End If
