@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On
 
 Imports System.Data.SqlServerCe
-Imports System.Windows.Forms.Form
 Imports System.Windows.Forms
 Imports dllEvrerel_cj.Enums
 

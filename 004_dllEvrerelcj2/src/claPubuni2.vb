@@ -33,9 +33,9 @@ Public Class claPubuni2
         Dim cErr As String = ""
 
         Try
-            Dim pa As String = System.IO.Path.GetDirectoryName(cPubuni2File)
-            If System.IO.Directory.Exists(pa) = False Then
-                System.IO.Directory.CreateDirectory(pa)
+            Dim cDir As String = System.IO.Path.GetDirectoryName(cPubuni2File)
+            If System.IO.Directory.Exists(cDir) = False Then
+                System.IO.Directory.CreateDirectory(cDir)
             End If
 
             Dim xmd As XmlDocument

@@ -30,10 +30,8 @@ Public Module modEnum
             ' GetNames and GetValues list members in the same order, so the index of a name also
             ' gives the position of its value.
             Dim aValues As Array = System.Enum.GetValues(oEnumType)         '获得枚举类型的所有对象
-            With aValues
-                '取出与成员名同一位置的枚举值并返回。
-                nReturn = CInt(aValues(nPosition))
-            End With
+            '取出与成员名同一位置的枚举值并返回。
+            nReturn = CInt(aValues(nPosition))
 
         End If
         z_GetValue = nReturn
