@@ -172,8 +172,7 @@ Namespace DatumDealProxy
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://EvrerelWebSiteMdf.net/ServerPara", RequestNamespace:="http://EvrerelWebSiteMdf.net/", ResponseNamespace:="http://EvrerelWebSiteMdf.net/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ServerPara(ByVal enServerPara As Integer, ByVal cPara1 As String) As Object
             Dim results() As Object = Me.Invoke("ServerPara", New Object() {enServerPara, cPara1})
-            ' Converting to Object changes nothing; the value is returned exactly as deserialized.
-            Return CType(results(0),Object)
+            Return results(0)
         End Function
         
         Public Function BeginServerPara(ByVal enServerPara As Integer, ByVal cPara1 As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
@@ -182,7 +181,7 @@ Namespace DatumDealProxy
         
         Public Function EndServerPara(ByVal asyncResult As System.IAsyncResult) As Object
             Dim results() As Object = Me.EndInvoke(asyncResult)
-            Return CType(results(0),Object)
+            Return results(0)
         End Function
         
         Public Overloads Sub ServerParaAsync(ByVal enServerPara As Integer, ByVal cPara1 As String)
@@ -403,7 +402,7 @@ Namespace DatumDealProxy
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://EvrerelWebSiteMdf.net/DatumOperate", RequestNamespace:="http://EvrerelWebSiteMdf.net/", ResponseNamespace:="http://EvrerelWebSiteMdf.net/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function DatumOperate(ByVal cXxkMm As String, ByVal cConnPara_jh As String, ByVal selCommandStr As String, ByVal nDetail As Integer) As Object
             Dim results() As Object = Me.Invoke("DatumOperate", New Object() {cXxkMm, cConnPara_jh, selCommandStr, nDetail})
-            Return CType(results(0),Object)
+            Return results(0)
         End Function
         
         Public Function BeginDatumOperate(ByVal cXxkMm As String, ByVal cConnPara_jh As String, ByVal selCommandStr As String, ByVal nDetail As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
@@ -412,7 +411,7 @@ Namespace DatumDealProxy
         
         Public Function EndDatumOperate(ByVal asyncResult As System.IAsyncResult) As Object
             Dim results() As Object = Me.EndInvoke(asyncResult)
-            Return CType(results(0),Object)
+            Return results(0)
         End Function
         
         Public Overloads Sub DatumOperateAsync(ByVal cXxkMm As String, ByVal cConnPara_jh As String, ByVal selCommandStr As String, ByVal nDetail As Integer)
