@@ -1,7 +1,7 @@
 Public Class ControlsTests
 
     <Fact>
-    Public Sub D1_GridOfRecords()
+    Public Sub GridOfRecords()
         Dim oCols As DataView = TempDirTest.Wj1bView(
             New Object() {"WJ1_C1", "标题", 100, 0, 20},
             New Object() {"WJ1_I1", "数量", 75, 0, 4},
@@ -70,7 +70,7 @@ Public Class ControlsTests
     End Function
 
     <Fact>
-    Public Sub D2_CategoryTree()
+    Public Sub CategoryTree()
         Using oForm As New Form(), oTree As New cjTreeEdit()
             oForm.Controls.Add(oTree)
             oForm.Show()

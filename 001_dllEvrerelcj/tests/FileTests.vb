@@ -10,7 +10,7 @@ Public Class FileTests
     End Function
 
     <Fact>
-    Public Sub D4_FileOperationsCarryTheHtmlCompanionFolder()
+    Public Sub FileOperationsCarryTheHtmlCompanionFolder()
         Dim cPage As String = MakePage("p")
         Assert.Equal(zc_Dir & "\p_files", modFileSystem.GetHtmChildWjj(cPage))
         Assert.Equal("_files", modFileSystem.GetHtmChildExten(cPage))
@@ -51,7 +51,7 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub D4_FolderAndPlainFileOperations()
+    Public Sub FolderAndPlainFileOperations()
         Dim cDir As String = zc_Dir & "\d1"
         Assert.Equal("", FileSysOperation(cDir, "", DatumOperDetail.CreateDir, True))
         Assert.Equal("", FileSysOperation(cDir & "\a.txt", "", DatumOperDetail.CreateFile, True))
@@ -68,7 +68,7 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub D5_FilesUnderAFolder()
+    Public Sub FilesUnderAFolder()
         Directory.CreateDirectory(zc_Dir & "\sub")
         File.WriteAllText(zc_Dir & "\a.txt", "abc")
         File.WriteAllText(zc_Dir & "\sub\b.dat", "x")
@@ -91,7 +91,7 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub D6_NewFileAllowedAtAPath()
+    Public Sub NewFileAllowedAtAPath()
         ' The folder part in this machine's form, as DirWriteOk compares it with its full path.
         Assert.Equal(1, modFileSystem.z_NewFileOk(zc_Dir & "/new\x.txt"))
         Assert.True(Directory.Exists(zc_Dir & "\new"))
@@ -99,7 +99,7 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub D15_AttachmentsUnderAUsersRights()
+    Public Sub AttachmentsUnderAUsersRights()
         Dim cFjDir As String = zc_Dir & "\Slwl_fj\Ljwj_001"
         Directory.CreateDirectory(cFjDir)
         File.WriteAllText(cFjDir & "\a.txt", "a")

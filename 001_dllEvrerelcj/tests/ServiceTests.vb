@@ -48,7 +48,7 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
-    Public Sub D16_TheTwelveOperations()
+    Public Sub TheTwelveOperations()
         Dim p As WebDatumDeal = zo_Proxy
         Assert.Equal("", p.DatumOpera2(zc_Mm, "", {"Create Table wj1_001 (rqsj Text, WJ1_C1 Text, WJ1_I1 Integer)",
             "Insert Into wj1_001 Values('r1','ab',1)", "Insert Into wj1_001 Values('r2','cd',2)", "Insert Into wj1_001 Values('r3','abc',3)",
@@ -91,7 +91,7 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
-    Public Sub D10_D11_WhereClausesRunOnTheService()
+    Public Sub WhereClausesRunOnTheService()
         Dim p As WebDatumDeal = zo_Proxy
         Assert.Equal("", p.DatumOpera2(zc_Mm, "", {"Create Table wj1_003 (rqsj Text, WJ1_C1 Text, WJ1_C2 Text, WJ1_T1 Text, wjzy Text, filenames Text, wjfl Text)",
             "Insert Into wj1_003 Values('r1','年度总结','张三','2024-2-5 9:3:0','','','01')",
@@ -112,7 +112,7 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
-    Public Sub D16_BeginEndAsyncAndCancel()
+    Public Sub BeginEndAsyncAndCancel()
         Dim p As WebDatumDeal = zo_Proxy
         Dim oResult As IAsyncResult = p.BeginServerPara(ServerPara.IsRegist, "", Nothing, Nothing)
         Assert.Equal("False", p.EndServerPara(oResult))

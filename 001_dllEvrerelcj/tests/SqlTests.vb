@@ -6,7 +6,7 @@ Public Class SqlTests
         New Object() {"WJ1_I1", "数量", 60, 0, 4})
 
     <Fact>
-    Public Sub D3_EnumMemberByNameOrValue()
+    Public Sub EnumMemberByNameOrValue()
         Assert.Equal(4, z_GetValue(GetType(XmAccessQx), "修改", -1))
         Assert.Equal(-1, z_GetValue(GetType(XmAccessQx), "修 改", -1))
         Assert.Equal(24, z_GetValue(GetType(DatumOperDetail), "CopyFolder", 0))
@@ -15,7 +15,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D7_UserNamePasswordAndRights()
+    Public Sub UserNamePasswordAndRights()
         Dim cYhName As String = "", cAccessMm As String = ""
         DatumDea_.z_SplitXxkMm("zhang~,~pw~,~3", cYhName, cAccessMm)
         Assert.Equal({"zhang", "pw"}, {cYhName, cAccessMm})
@@ -66,7 +66,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D8_ServerParametersWithTheRegistrationCheckInForce()
+    Public Sub ServerParametersWithTheRegistrationCheckInForce()
         Dim cOldPath As String = shaDefaultPath
         shaDefaultPath = Path.Combine(Path.GetTempPath(), "dllEvrerelReg_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(shaDefaultPath)
@@ -86,7 +86,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D9_TableNamesAndPartsOfCommands()
+    Public Sub TableNamesAndPartsOfCommands()
         Assert.Equal("001", DatumDea_.z_GetBmc("001"))
         Assert.Equal("", DatumDea_.z_GetBmc(""))
         Assert.Equal("002", DatumDea_.z_GetBmc("D:\data\Slwl_fj\Ljwj_002\a.txt"))
@@ -122,7 +122,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D10_SearchConditionsToAWhereClause()
+    Public Sub SearchConditionsToAWhereClause()
         Dim cWhere As String = ""
         Assert.False(DatumDea_.GetWj1SqlComm_tj(cWhere, zo_Wj1b, "001", 0, "WJ1_C1", 0, "a", "False"))
         Assert.True(DatumDea_.GetWj1SqlComm_tj(cWhere, zo_Wj1b, "001", 1, "WJ1_C1", 0, "a", "False"))
@@ -142,7 +142,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D10_EachFieldKind()
+    Public Sub WhereClauseOfEachFieldKind()
         Dim cIn As String = " rqsj IN (SELECT Distinct rqsj_1c AS rqsj FROM wj1_001c WHERE wbnr_1c Like '%ab%'))"
         Assert.Equal("(WJ1_C1+WJ1_C2 Like '%ab%' OR wjzy Like '%ab%' OR (filenames Like '%ab%' OR" & cIn & ")",
                      DatumDea_.GetWj1SqlComm_1(zo_Wj1b, "001", "", 0, "ab", "False"))
@@ -172,7 +172,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D11_CategoryFilters()
+    Public Sub CategoryFilters()
         Assert.Equal("wjfl<>'zzzzzz' AND ','+wjfl Not Like '%,z0%' AND ','+wjfl Not Like '%,A%'", DatumDea_.GetWj1SqlComm_2("", ",z0,A,"))
         Assert.Equal("wjfl<>'zzzzzz'", DatumDea_.GetWj1SqlComm_2("", ""))
         Assert.Equal("','+a.wjfl Like '%,A%' AND ','+a.wjfl Not Like '%,A01%'", DatumDea_.GetWj1SqlComm_2("A", ",A01,B,", "a."))
@@ -187,7 +187,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D12_PageOfRecords()
+    Public Sub PageOfRecords()
         Assert.Equal("Select Top (20) WJ1_C1, WJ1_I1 From wj1_001 Where 1=1 ORDER BY WJ1_I1 DESC",
                      DatumDea_.GetWj1SqlComm_00(SjkTYpe.sdf, "wj1_001", "WJ1_C1, WJ1_I1", "1=1", "WJ1_I1~,~1", 1, 20))
         Assert.Equal("Select Top 10 WJ1_C1 From wj1_001 Where 1=1 ORDER BY rqsj DESC",
@@ -202,7 +202,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D13_RecordRightsInItsRqsj()
+    Public Sub RecordRightsInItsRqsj()
         Assert.Equal("20231F309_2", DatumDea_.z_RqsjEncry("20231ABC", 2))
         Assert.Equal(2, DatumDea_.z_GetWjnrQx("20231F309_2"))
         Assert.Equal("ab__1", DatumDea_.z_RqsjEncry("ab", 1))
@@ -211,7 +211,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub D14_TableContents()
+    Public Sub TableContents()
         Assert.Equal(XxkIsFull.NoFull, DatumDea_.z_XxkIsFull("899"))
         Assert.Equal(XxkIsFull.NearFull, DatumDea_.z_XxkIsFull("950"))
         Assert.Equal(XxkIsFull.IsFull, DatumDea_.z_XxkIsFull("1000"))

@@ -32,7 +32,7 @@ Public Class SConditionTests
     End Function
 
     <Fact>
-    Public Sub S1_ConditionsToAWhereClauseAndBack()
+    Public Sub ConditionsToAWhereClauseAndBack()
         Using oForm As New Form()
             oForm.Show()
             Dim oSet As cjSCondition_a = NewSet(oForm)

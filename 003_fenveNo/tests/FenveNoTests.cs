@@ -18,7 +18,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F1_DatesFromAndToText()
+    public void DatesFromAndToText()
     {
         DateTime dTime = new DateTime(2023, 3, 5, 7, 8, 9, 500);
         Assert.Equal(new DateTime(2023, 3, 5), namDates.StrToDate("2023-03-05"));
@@ -32,7 +32,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F2_TimesMinusFlagsAcrossAYearEnd()
+    public void TimesMinusFlagsAcrossAYearEnd()
     {
         DateTime dStart = new DateTime(2020, 12, 31, 23, 0, 0);
         DateTime dEnd = new DateTime(2021, 1, 1, 1, 2, 3);
@@ -47,7 +47,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F3_DirWriteOk()
+    public void FolderCanTakeFiles()
     {
         Assert.Equal("", namEnvironment.DirWriteOk(zc_Dir));
         Assert.True(namEnvironment.DirWriteOk(zc_Dir + "\\", false));
@@ -62,7 +62,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F4_UniqueIdsAndNames()
+    public void UniqueIdsAndNames()
     {
         Assert.True(namEnvironment.UniqueStr().Length <= 18);
         Assert.Equal("FF", namEnvironment.UniqueStr2_1(255));
@@ -94,7 +94,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F5_FileContentsAsBytesBase64AndByteStrings()
+    public void FileContentsAsBytesBase64AndByteStrings()
     {
         byte[] aByte = { 0, 1, 127, 128, 255 };
         string cFile = Path.Combine(zc_Dir, "sub", "b.bin");
@@ -121,7 +121,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F6_FileNameAllowed()
+    public void FileNameAllowed()
     {
         Assert.True(namFiles.FNameOk("report.txt", 0, false));
         Assert.False(namFiles.FNameOk("a/b.txt", 0, false));
@@ -131,7 +131,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F7_FileIdAndFreeFile()
+    public void FileIdAndFreeFile()
     {
         string cFile = Path.Combine(zc_Dir, "e.txt");
         Assert.Equal("", namFiles.GetFileId(cFile));
@@ -148,7 +148,7 @@ public class FenveNoTests : IDisposable
     }
 
     [Fact]
-    public void F8_InstalledFontNames()
+    public void InstalledFontNames()
     {
         var aFamilies = new System.Drawing.Text.InstalledFontCollection().Families;
         string[] aNames = namEnvironment.GetFontNames();

@@ -11,7 +11,7 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub E1_PerScreenSettingsLists()
+    Public Sub PerScreenSettingsLists()
         modGlobal.shaDataConllPath = zc_PriDir
         Assert.Null(claPriPara.z_GetFlBrows1())
         claPriPara.z_PutFlBrows1(New String() {"a~,~1", " b ", "中文"})
@@ -23,7 +23,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub E2_WindowSizeAndPlaceWithinTheScreen()
+    Public Sub WindowSizeAndPlaceWithinTheScreen()
         modGlobal.shaDataConllPath = zc_PriDir
         Dim oArea As Drawing.Rectangle = Screen.GetWorkingArea(New Drawing.Point(0, 0))
         Dim nWidth, nHeight As Integer
@@ -41,7 +41,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub E3_ProgramSettings()
+    Public Sub ProgramSettings()
         Dim cDir As String = NewDataDir()
         claPubuni2.MainCaption = "测试"
         claPubuni2.MainWidth = 900
@@ -87,7 +87,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub E4_StartPassword()
+    Public Sub StartPassword()
         Dim cDir As String = NewDataDir()
         Assert.True(claPubuni2.PutPassWord("secret", cDir))
         Assert.Equal("secret", claPubuni2.GetPassWord(cDir))
