@@ -81,14 +81,14 @@ namespace fenveNo
             string cStr;
             try
             {
-                int fs, mm, hs, ds, yy, mon;
+                int ss, mm, hs, ds, yy, mon;
                 yy = dTime.Year;
                 mon = dTime.Month;
                 ds = dTime.Day;
                 hs = dTime.Hour;
                 mm = dTime.Minute;
-                fs = dTime.Second;
-                cStr = yy.ToString() + "-" + mon.ToString() + "-" + ds.ToString() + " " + hs.ToString() + ":" + mm.ToString() + ":" + fs.ToString();
+                ss = dTime.Second;
+                cStr = yy.ToString() + "-" + mon.ToString() + "-" + ds.ToString() + " " + hs.ToString() + ":" + mm.ToString() + ":" + ss.ToString();
 
             }
             catch (System.Exception myEx)
@@ -143,11 +143,11 @@ namespace fenveNo
             int nTmp = 0;
             try
             {
-                int yy1, yy2, jr1, jr2, ss2, ff1, ff2, mrs, hs, mm, sd;
+                int yy1, yy2, jr1, jr2, hs2, ff1, ff2, mrs, hs1, ss2, ss1;
                 yy1 = tTimeStart.Year; jr1 = tTimeStart.DayOfYear;
-                hs = tTimeStart.Hour; ff1 = tTimeStart.Minute; sd = tTimeStart.Second;
+                hs1 = tTimeStart.Hour; ff1 = tTimeStart.Minute; ss1 = tTimeStart.Second;
                 yy2 = tTimeEnd.Year; jr2 = tTimeEnd.DayOfYear;
-                ss2 = tTimeEnd.Hour; ff2 = tTimeEnd.Minute; mm = tTimeEnd.Second;
+                hs2 = tTimeEnd.Hour; ff2 = tTimeEnd.Minute; ss2 = tTimeEnd.Second;
                 switch (nFlag)
                 {
                     case 1:
@@ -165,22 +165,22 @@ namespace fenveNo
                         // Hours are days * 24 plus the raw hour difference, so a negative hour
                         // delta is offset by whole days. For example 23:00 to 01:00 the next day
                         // gives 24 + (1 - 23) = 2.
-                        nTmp = checked(mrs * 24 + (ss2 - hs));
+                        nTmp = checked(mrs * 24 + (hs2 - hs1));
                         break;
                     case 4:
                         mrs = checked((new DateTime(yy2, 1, 1) - new DateTime(yy1, 1, 1)).Days);
                         mrs = checked(mrs + (jr2 - jr1));
-                        hs = checked(mrs * 24 + (ss2 - hs));
-                        nTmp = checked(hs * 60 + (ff2 - ff1));
+                        hs1 = checked(mrs * 24 + (hs2 - hs1));
+                        nTmp = checked(hs1 * 60 + (ff2 - ff1));
                         break;
                     case 5:
                         mrs = checked((new DateTime(yy2, 1, 1) - new DateTime(yy1, 1, 1)).Days);
                         mrs = checked(mrs + (jr2 - jr1));
-                        hs = checked(mrs * 24 + (ss2 - hs));
-                        hs = checked(hs * 60 + (ff2 - ff1));
+                        hs1 = checked(mrs * 24 + (hs2 - hs1));
+                        hs1 = checked(hs1 * 60 + (ff2 - ff1));
                         // In seconds, a span of roughly 68 years exceeds int range. The checked
                         // block then throws and the method returns 0.
-                        nTmp = checked(hs * 60 + (mm - sd));
+                        nTmp = checked(hs1 * 60 + (ss2 - ss1));
                         break;
                 }
 
